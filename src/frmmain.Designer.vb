@@ -116,7 +116,7 @@ Partial Class FrmMain
         '
         'Timer1
         '
-        Me.Timer1.Interval = 1000
+        Me.Timer1.Interval = 250
         '
         'MenuStrip1
         '

@@ -53,7 +53,7 @@ Class FrmMain
                     ' Nein? Nicht verbunden.
                     If Not failed Then
                         If DatePicker.Checked Then
-                            NotifyIcon1.Text = "Poweroff: " & datumunduhrzeit & " &&& Winamp (" & LstActions.SelectedItem.ToString & ")"
+                            NotifyIcon1.Text = "Poweroff: " & datumunduhrzeit & "&Winamp (" & LstActions.SelectedItem.ToString & ")"
                         Else
                             NotifyIcon1.Text = "Poweroff: Winamp (" & LstActions.SelectedItem.ToString & ")"
                         End If
@@ -74,8 +74,8 @@ Class FrmMain
     End Sub
 
     Private Sub NotifyIcon1_Click(sender As Object, e As EventArgs) Handles NotifyIcon1.Click
+        Timer1.Enabled = False
         If Not server Is Nothing Then
-            ' StopServer also disables Timer1, cancelling the pending action.
             StopServer()
         End If
         Me.ShowInTaskbar = True
@@ -84,9 +84,9 @@ Class FrmMain
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        ' Exact text match: the string built in btnok_Click must equal Date.Now.ToString under the
-        ' running culture, and a one-second tick must land inside that second.
-        If datumunduhrzeit = Date.Now.ToString Then
+        ' Exact text match with the format built in btnok_Click; the tick is shorter than a second
+        ' so that every second gets one.
+        If datumunduhrzeit = Date.Now.ToString("dd.MM.yyyy HH:mm:ss") Then
             If CbxWinamp.Checked Then
                 ' Releases the port before the machine acts.
                 server.Stop()
@@ -163,11 +163,10 @@ Class FrmMain
                 Dim i As Int32
                 ' Loop to receive all the data sent by the client.
                 i = stream.Read(bytes, 0, bytes.Length)
-                ' Reads until the client closes. Data keeps only the last chunk, so the message
-                ' must arrive in one read of at most 1025 bytes.
+                ' Reads until the client closes, keeping every chunk.
                 While Not i = 0
                     ' Translate data bytes to a ASCII string.
-                    data = System.Text.Encoding.ASCII.GetString(bytes, 0, i)
+                    data &= System.Text.Encoding.ASCII.GetString(bytes, 0, i)
                     i = stream.Read(bytes, 0, bytes.Length)
                 End While
                 ' Shutdown and end connection
