@@ -86,7 +86,7 @@ Class FrmMain
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' Exact text match with the format built in btnok_Click; the tick is shorter than a second
         ' so that every second gets one.
-        If datumunduhrzeit = Date.Now.ToString("dd.MM.yyyy HH:mm:ss") Then
+        If DatePicker.Checked AndAlso datumunduhrzeit = Date.Now.ToString("dd.MM.yyyy HH:mm:ss") Then
             If CbxWinamp.Checked Then
                 ' Releases the port before the machine acts.
                 server.Stop()

@@ -143,7 +143,11 @@ Public Class FrmMainTests
         Assert.True(InTray())
         ClickTrayIcon()
         Assert.True(form.Visible)
+        form.DatePicker.Checked = False
+        form.CbxWinamp.Checked = True
+        form.BtnOK.PerformClick()
         Assert.False(Pump(Function() form.NotifyIcon1.Text = Done, 3))
+        ClickTrayIcon()
     End Sub
 
     <Fact>
