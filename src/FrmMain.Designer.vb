@@ -139,7 +139,7 @@ Partial Class FrmMain
         Me.ÜberPoweroffToolStripMenuItem.Size = New System.Drawing.Size(118, 20)
         Me.ÜberPoweroffToolStripMenuItem.Text = "Info über Poweroff"
         '
-        'frmmain
+        'FrmMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -151,7 +151,7 @@ Partial Class FrmMain
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
         Me.MainMenuStrip = Me.MenuStrip1
         Me.MaximizeBox = False
-        Me.Name = "frmmain"
+        Me.Name = "FrmMain"
         Me.Text = "Poweroff"
         Me.GrpWhen.ResumeLayout(False)
         Me.GrpWhen.PerformLayout()
