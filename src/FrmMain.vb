@@ -15,7 +15,7 @@ Class FrmMain
         TimePicker.Enabled = DatePicker.Checked
     End Sub
 
-    Private Sub btnok_Click(sender As Object, e As EventArgs) Handles BtnOK.Click
+    Private Sub BtnOK_Click(sender As Object, e As EventArgs) Handles BtnOK.Click
         If DatePicker.Checked Or CbxWinamp.Checked Then
 
             Dim daten_in_ordnung As Boolean = True
@@ -33,7 +33,7 @@ Class FrmMain
                     daten_in_ordnung = False
                 End If
                 ' benachrichtigungssystemsteuerung..
-                If Daten_in_Ordnung Then
+                If daten_in_ordnung Then
                     datumunduhrzeit = (DatePicker.Value.ToString("dd.MM.yyyy") & " " & TimePicker.Value.ToString("HH:mm:ss"))
                     If CbxWinamp.Checked Then
                         NotifyIcon1.Text = "Poweroff: " & datumunduhrzeit & "&Winamp (" & LstActions.SelectedItem.ToString & ")"
@@ -45,7 +45,7 @@ Class FrmMain
             ' Stays False when Winamp is unchecked, so tray mode starts without a listener.
             Dim failed As Boolean
             ' Alles OK -> loslegen
-            If Daten_in_Ordnung Then
+            If daten_in_ordnung Then
                 ' -------------------------- WINAMP ------------------------- '
                 If CbxWinamp.Checked Then
                     ' Kann Plugin-Nachricht empfangen werden?
@@ -84,7 +84,7 @@ Class FrmMain
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        ' Exact text match with the format built in btnok_Click; the tick is shorter than a second
+        ' Exact text match with the format built in BtnOK_Click; the tick is shorter than a second
         ' so that every second gets one.
         If DatePicker.Checked AndAlso datumunduhrzeit = Date.Now.ToString("dd.MM.yyyy HH:mm:ss") Then
             If CbxWinamp.Checked Then
