@@ -28,7 +28,7 @@ Class FrmMain
             If DatePicker.Checked Then
                 ' Zeit vor jetzt?
                 If CDate(TimePicker.Value.ToString("HH:mm:ss")) <= TimeOfDay And
-                    CDate(DatePicker.Value.ToString("d")) = CDate(Today.ToShortDateString) Then
+                    DatePicker.Value.Date = Today Then
                     MessageBox.Show("Uhrzeit ungültig!")
                     daten_in_ordnung = False
                 End If
