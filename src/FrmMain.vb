@@ -131,9 +131,7 @@ Class FrmMain
     Private Function Listen() As Boolean
         Try
             Dim port As Int32 = 13000
-            Dim localAddr As IPAddress = IPAddress.Parse("127.0.0.1")
-            server = Nothing
-            server = New TcpListener(localAddr, port)
+            server = New TcpListener(IPAddress.Loopback, port)
             server.Start()
             Return False
         Catch e As SocketException
